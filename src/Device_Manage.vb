@@ -1,0 +1,205 @@
+Imports System.IO
+
+Public Class Device_Manage
+    Public strSavePath As String = ""
+
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        ' Quitting always saves to strSavePath, which the caller must set beforehand.
+        SaveDeviceListToFile(strSavePath)
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
+    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.Close()
+    End Sub
+
+    Private Sub btAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btAdd.Click
+        AddItemDlg.mtbUid.Text = ""
+        AddItemDlg.tbName.Text = "Name" + dgviewDevice.Rows.Count().ToString
+        Dim res As DialogResult = AddItemDlg.ShowDialog()
+        If (res = DialogResult.OK) Then
+            Dim datarow As New DataGridViewRow
+            Dim cell As DataGridViewCell
+
+            ' Cells must be added in grid column order: Enable, SN, Name, UID, Channel, Type,
+            ' Color, Visible.
+            cell = New DataGridViewCheckBoxCell
+            CType(cell, DataGridViewCheckBoxCell).Value = True
+            datarow.Cells.Add(cell)
+
+            cell = New DataGridViewTextBoxCell
+            ' SN is 1-based. With 2 rows already present, the new row gets SN 3 and the default
+            ' name "Name2".
+            CType(cell, DataGridViewTextBoxCell).Value = dgviewDevice.Rows.Count + 1
+            datarow.Cells.Add(cell)
+
+            cell = New DataGridViewTextBoxCell
+            CType(cell, DataGridViewTextBoxCell).Value = AddItemDlg.tbName.Text
+            datarow.Cells.Add(cell)
+
+            cell = New DataGridViewTextBoxCell
+            CType(cell, DataGridViewTextBoxCell).Value = AddItemDlg.mtbUid.Text
+            datarow.Cells.Add(cell)
+
+            cell = New DataGridViewTextBoxCell
+            CType(cell, DataGridViewTextBoxCell).Value = AddItemDlg.numChn.Value
+            datarow.Cells.Add(cell)
+
+            cell = New DataGridViewTextBoxCell
+            CType(cell, DataGridViewTextBoxCell).Value = AddItemDlg.comboType.Text
+            ' The Tag keeps the type combo index and is saved as its own field. After a load it
+            ' holds the index as a string.
+            CType(cell, DataGridViewTextBoxCell).Tag = AddItemDlg.comboType.SelectedIndex
+            datarow.Cells.Add(cell)
+
+            cell = New DataGridViewTextBoxCell
+            ' The colour cell has no value. The colour exists only in its BackColor.
+            CType(cell, DataGridViewTextBoxCell).Style.BackColor = AddItemDlg.lblColor.BackColor
+            datarow.Cells.Add(cell)
+
+            cell = New DataGridViewCheckBoxCell
+            CType(cell, DataGridViewCheckBoxCell).Value = True
+            datarow.Cells.Add(cell)
+
+            dgviewDevice.Rows.Add(datarow)
+        End If
+
+    End Sub
+
+    Private Sub btDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btDel.Click
+        If dgviewDevice.SelectedRows.Count > 0 Then
+            dgviewDevice.Rows.Remove(dgviewDevice.SelectedRows.Item(0))
+
+            Dim i As Integer
+            ' Renumbers SN so it stays 1..n after a removal.
+            For i = 0 To dgviewDevice.Rows.Count - 1
+                dgviewDevice.Rows(i).Cells(1).Value = i + 1
+            Next
+
+        End If
+    End Sub
+
+    Private Sub btClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btClear.Click
+        dgviewDevice.Rows.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' Reads nine comma-separated fields per line in grid column order. A missing file leaves the
+    ''' grid as it is. Otherwise the grid is cleared first, and any parse error stops loading but
+    ''' keeps the rows added so far.
+    ''' </summary>
+    Sub LoadDeviceListFromFile(ByVal strFile As String)
+        If Not File.Exists(strFile) Then : Exit Sub : End If
+
+        ' Uses the system ANSI code page, the same encoding SaveDeviceListToFile writes with.
+        Dim rd As New StreamReader(strFile, System.Text.Encoding.Default)
+        Dim arStr() As String
+        Dim str As String = ""
+
+        Try
+            dgviewDevice.Rows.Clear()
+            While Not rd.EndOfStream
+                str = rd.ReadLine()
+                ' The first empty line ends reading, so any lines after it are ignored.
+                If str.Length = 0 Then : Exit While : End If
+                arStr = Split(str, ",")
+                Dim dr As New DataGridViewRow()
+                Dim cell As DataGridViewCell
+
+                cell = New DataGridViewCheckBoxCell
+                CType(cell, DataGridViewCheckBoxCell).Value = CBool(arStr(0))
+                dr.Cells.Add(cell)
+
+                cell = New DataGridViewTextBoxCell
+                CType(cell, DataGridViewTextBoxCell).Value = arStr(1)
+                dr.Cells.Add(cell)
+
+                cell = New DataGridViewTextBoxCell
+                CType(cell, DataGridViewTextBoxCell).Value = arStr(2)
+                dr.Cells.Add(cell)
+
+                cell = New DataGridViewTextBoxCell
+                CType(cell, DataGridViewTextBoxCell).Value = arStr(3)
+                dr.Cells.Add(cell)
+
+                cell = New DataGridViewTextBoxCell
+                CType(cell, DataGridViewTextBoxCell).Value = arStr(4)
+                dr.Cells.Add(cell)
+
+                cell = New DataGridViewTextBoxCell
+                CType(cell, DataGridViewTextBoxCell).Value = arStr(5)
+                CType(cell, DataGridViewTextBoxCell).Tag = arStr(6)
+                dr.Cells.Add(cell)
+
+                cell = New DataGridViewTextBoxCell
+                CType(cell, DataGridViewTextBoxCell).Style.BackColor = Drawing.Color.FromArgb(CInt(arStr(7)))
+                dr.Cells.Add(cell)
+
+                cell = New DataGridViewCheckBoxCell
+                CType(cell, DataGridViewCheckBoxCell).Value = CBool(arStr(8))
+                dr.Cells.Add(cell)
+
+                dgviewDevice.Rows.Add(dr)
+            End While
+        Catch ex As Exception
+
+        End Try
+
+        rd.Close()
+
+    End Sub
+
+    ''' <summary>
+    ''' Overwrites the file. The field order here must match LoadDeviceListFromFile: Enable, SN,
+    ''' Name, UID, Channel, Type text, Type tag, colour, Visible.
+    ''' </summary>
+    Private Sub SaveDeviceListToFile(ByVal strFile As String)
+        Dim sw As New StreamWriter(strFile, False, System.Text.Encoding.Default)
+        Dim str As String = ""
+
+        For Each drw As DataGridViewRow In dgviewDevice.Rows
+            str = drw.Cells.Item(0).Value
+            str &= "," & drw.Cells.Item(1).Value
+            str &= "," & drw.Cells.Item(2).Value
+            str &= "," & drw.Cells.Item(3).Value
+            str &= "," & drw.Cells.Item(4).Value
+            str &= "," & drw.Cells.Item(5).Value
+            str &= "," & drw.Cells.Item(5).Tag
+            ' Colour is stored only as a signed ARGB integer, which Load turns back with
+            ' Color.FromArgb. For example, White is written as -1.
+            str += "," & drw.Cells.Item(6).Style.BackColor.ToArgb()
+            str &= "," & drw.Cells.Item(7).Value
+
+            sw.WriteLine(str)
+        Next
+
+        sw.Close()
+    End Sub
+
+    Private Sub Device_Manage_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+
+    End Sub
+
+    Private Sub btSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSave.Click
+        Dim sdlg As New SaveFileDialog
+        sdlg.InitialDirectory = Application.StartupPath
+        sdlg.Filter = "DAT File (*.dat)|*.dat||"
+
+        If sdlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            SaveDeviceListToFile(sdlg.FileName())
+        End If
+
+    End Sub
+
+    Private Sub btLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btLoad.Click
+        Dim odlg As New OpenFileDialog
+        odlg.InitialDirectory = Application.StartupPath
+        odlg.Filter = "DAT File (*.dat)|*.dat||"
+
+        If odlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            Me.LoadDeviceListFromFile(odlg.FileName)
+        End If
+    End Sub
+End Class
