@@ -889,6 +889,7 @@ Public Class Form1
         Dim datatypes() As Byte = Nothing
         Dim series As Steema.TeeChart.Styles.Line
         Dim prohum, protemp As Boolean, j As Integer, seriesIndex As Integer
+        Dim seriesIndexes() As Integer = Nothing
         Dim test As String
 
         '第一行颜色
@@ -906,6 +907,7 @@ Public Class Form1
         labels = Split(label, ",", , CompareMethod.Binary)
         If labels.Length > 0 Then
             ReDim datatypes(labels.Length - 1)
+            ReDim seriesIndexes(labels.Length - 1)
             For i = 0 To labels.Length - 1
                 dgviewLog.Columns.Add("col", labels(i))
 
@@ -918,11 +920,13 @@ Public Class Form1
                         series = tchartHum.Series.Add(New Steema.TeeChart.Styles.Line)
                         series.ColorEach = False
                         series.Color = clrs(i)
+                        seriesIndexes(i) = tchartHum.Series.Count - 1
                     ElseIf test = "T" Then
                         datatypes(i) = 1
                         series = tchartTemp.Series.Add(New Steema.TeeChart.Styles.Line)
                         series.ColorEach = False
                         series.Color = clrs(i)
+                        seriesIndexes(i) = tchartTemp.Series.Count - 1
                     Else
                     End If
                 End If
@@ -960,7 +964,6 @@ Public Class Form1
                     cell.Style.ForeColor = clrs(0)
                     row.Cells.Add(cell)
 
-                    seriesIndex = 0
                     time = labels(1)
                     For i = 1 To labels.Length - 1 Step 1
                         cell = New DataGridViewTextBoxCell
@@ -975,6 +978,7 @@ Public Class Form1
                         row.Cells.Add(cell)
 
                         If i > 1 Then
+                            seriesIndex = seriesIndexes(i)
                             Select Case datatypes(i)
                                 Case 1
                                     ' NULL and DIS add no point but set the flag, so the next
@@ -1072,6 +1076,7 @@ Public Class Form1
 
             tchartTemp.Axes.Bottom.SetMinMax(XValue1, XValue2)
             tchartHum.Axes.Bottom.SetMinMax(XValue1, XValue2)
+            CursorVisibleControl()
 
             ' The start point is updated after each move so each event applies only its own
             ' increment.
@@ -1119,6 +1124,7 @@ Public Class Form1
                 tchartHum.Axes.Bottom.SetMinMax(XValue1, XValue2)
 
             End If
+            CursorVisibleControl()
 
         ElseIf (e.Button = Windows.Forms.MouseButtons.Right) Then
 
@@ -1177,6 +1183,7 @@ Public Class Form1
 
             tchartHum.Axes.Bottom.SetMinMax(XValue1, XValue2)
             tchartTemp.Axes.Bottom.SetMinMax(XValue1, XValue2)
+            CursorVisibleControl()
 
             g_MousePre_Hum = e.Location
 
@@ -1219,6 +1226,7 @@ Public Class Form1
                 tchartTemp.Axes.Bottom.SetMinMax(XValue1, XValue2)
 
             End If
+            CursorVisibleControl()
 
         ElseIf (e.Button = Windows.Forms.MouseButtons.Right) Then
 
@@ -1239,6 +1247,7 @@ Public Class Form1
             ' The cursor X is the row index, matching the X used when the point was logged.
             pCursor_Hum.XValue = dgviewLog.SelectedRows.Item(0).Index
             pCursor_Temp.XValue = dgviewLog.SelectedRows.Item(0).Index
+            CursorVisibleControl()
         End If
     End Sub
 

@@ -116,16 +116,19 @@ Public Class HIDClass
     Public Function HID_GetManufacturerString() As String
         Dim DataString As Byte() = New Byte(256) {}
         Dim Result As String = ""
+        If HidApiDeclarations.HidD_GetManufacturerString(HIDHandle, DataString(0), DataString.Length) Then Result = System.Text.Encoding.Unicode.GetString(DataString).Split(Chr(0))(0)
         Return Result
     End Function
     Public Function HID_GetProductString() As String
         Dim DataString As Byte() = New Byte(256) {}
         Dim Result As String = ""
+        If HidApiDeclarations.HidD_GetProductString(HIDHandle, DataString(0), DataString.Length) Then Result = System.Text.Encoding.Unicode.GetString(DataString).Split(Chr(0))(0)
         Return Result
     End Function
     Public Function HID_GetSerialNumberString() As String
         Dim DataString As Byte() = New Byte(256) {}
         Dim Result As String = ""
+        If HidApiDeclarations.HidD_GetSerialNumberString(HIDHandle, DataString(0), DataString.Length) Then Result = System.Text.Encoding.Unicode.GetString(DataString).Split(Chr(0))(0)
         Return Result
     End Function
 
