@@ -16,7 +16,6 @@ Module Ui
         "True,5,Gone,00 00 09,1,Temprature,1,-16777216,True" & vbLf
     Public ReadOnly DeviceListFile As String = Application.StartupPath & "/devicelist.dat"
     Public ReadOnly Settings As RF2410U_GatherNet_App.My.MySettings = RF2410U_GatherNet_App.My.MySettings.Default
-    Public ReadOnly Forms As RF2410U_GatherNet_App.My.MyProject.MyForms = RF2410U_GatherNet_App.My.MyProject.Forms
 
     Function OpenForm1(Optional plugged As Boolean = True) As Form1
         If plugged Then IO.File.WriteAllText(GatewayFile, Gateway) Else IO.File.Delete(GatewayFile)

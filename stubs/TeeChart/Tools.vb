@@ -30,13 +30,12 @@ Namespace Tools
             End Set
         End Property
 
-        ' A vertical line across the plotting area while XValue is in the bottom axis range.
+        ' A vertical line across the plotting area while the pen is visible.
         Friend Overrides Sub Paint(g As Graphics)
+            If Not Pen.Visible Then Return
             Dim bottom As Axis = Chart.Axes.Bottom
-            Dim min As Double = bottom.Minimum, max As Double = bottom.Maximum
-            If Not Pen.Visible OrElse fXValue < min OrElse fXValue > max Then Return
             Dim r As Rectangle = Chart.ChartRect
-            Dim x As Single = bottom.ToPixel(fXValue, min, max)
+            Dim x As Single = bottom.ToPixel(fXValue, bottom.Minimum, bottom.Maximum)
             Using p As New System.Drawing.Pen(Pen.Color, Pen.Width)
                 g.DrawLine(p, x, r.Top, x, r.Bottom)
             End Using
