@@ -497,6 +497,7 @@ Public Class Form1
             End If
 
         Next
+        VisibleRefresh()
 
     End Sub
 

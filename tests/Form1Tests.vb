@@ -113,6 +113,19 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub ARowSavedHiddenKeepsItsSeriesHiddenAtStartAndOnGo()
+        form = OpenForm1(deviceList:=Devices.Replace("-16711936,True", "-16711936,False"))
+        Dim visibility = Function(chart As Steema.TeeChart.TChart) Enumerable.Range(0, chart.Series.Count).Select(Function(i) chart.Series(i).Visible).ToArray()
+        Assert.Equal({True, False, True}, visibility(form.tchartTemp))
+        Assert.Equal({True, False}, visibility(form.tchartHum))
+        form.btGo.PerformClick()
+        Pump(Function() form.dgviewLog.Rows.Count >= 1)
+        Assert.Equal({True, False, True}, visibility(form.tchartTemp))
+        Assert.Equal({True, False}, visibility(form.tchartHum))
+        form.btGo.PerformClick()
+    End Sub
+
+    <Fact>
     Public Sub AddRefusesAnEmptyNameAndStaysOpen()
         form = OpenForm1()
         Dim messages As New List(Of String), stayedOpen As Boolean, rows As Integer

@@ -17,9 +17,9 @@ Module Ui
     Public ReadOnly DeviceListFile As String = Application.StartupPath & "/devicelist.dat"
     Public ReadOnly Settings As RF2410U_GatherNet_App.My.MySettings = RF2410U_GatherNet_App.My.MySettings.Default
 
-    Function OpenForm1(Optional plugged As Boolean = True) As Form1
+    Function OpenForm1(Optional plugged As Boolean = True, Optional deviceList As String = Devices) As Form1
         If plugged Then IO.File.WriteAllText(GatewayFile, Gateway) Else IO.File.Delete(GatewayFile)
-        IO.File.WriteAllText(DeviceListFile, Devices)
+        IO.File.WriteAllText(DeviceListFile, deviceList)
         Dim form As New Form1
         form.Show()
         Pump(Function() False, 200)

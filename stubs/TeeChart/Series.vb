@@ -53,8 +53,19 @@ Namespace Styles
         Friend Chart As TChart
         Friend ReadOnly Points As New List(Of SeriesPoint)
 
+        Private fVisible As Boolean = True
+
         Public Property Title As String = ""
-        Public Property Visible As Boolean = True
+        Public Property Visible As Boolean
+            Get
+                Return fVisible
+            End Get
+            Set(value As Boolean)
+                fVisible = value
+                If Chart IsNot Nothing Then Chart.Invalidate()
+            End Set
+        End Property
+
         Public Property Color As Color = Color.Red
         Public Property ColorEach As Boolean
         Public ReadOnly Property LinePen As New Drawing.ChartPen
