@@ -7,7 +7,8 @@ Public Class AddItemDlg
             Exit Sub
         End If
 
-        If mtbUid.Text.Length = 0 Then
+        ' The UID must fill the mask with three hex bytes, as UpdateLogListColumn reads them.
+        If Not mtbUid.MaskCompleted OrElse Not IsNumeric("&H" & Replace(mtbUid.Text, " ", "")) Then
             MsgBox("UID is invalid")
             Exit Sub
         End If

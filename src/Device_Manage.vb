@@ -104,7 +104,7 @@ Public Class Device_Manage
                 str = rd.ReadLine()
                 ' The first empty line ends reading, so any lines after it are ignored.
                 If str.Length = 0 Then : Exit While : End If
-                arStr = Split(str, ",")
+                arStr = SplitFields(str)
                 Dim dr As New DataGridViewRow()
                 Dim cell As DataGridViewCell
 
@@ -162,10 +162,10 @@ Public Class Device_Manage
         For Each drw As DataGridViewRow In dgviewDevice.Rows
             str = drw.Cells.Item(0).Value
             str &= "," & drw.Cells.Item(1).Value
-            str &= "," & drw.Cells.Item(2).Value
+            str &= "," & QuoteField(drw.Cells.Item(2).Value)
             str &= "," & drw.Cells.Item(3).Value
             str &= "," & drw.Cells.Item(4).Value
-            str &= "," & drw.Cells.Item(5).Value
+            str &= "," & QuoteField(drw.Cells.Item(5).Value)
             str &= "," & drw.Cells.Item(5).Tag
             ' Colour is stored only as a signed ARGB integer, which Load turns back with
             ' Color.FromArgb. For example, White is written as -1.

@@ -5,6 +5,8 @@
 Module FileIOApiDeclarations
     Public Const WAIT_OBJECT_0 As Integer = 0
     Public Const WAIT_TIMEOUT As Integer = &H102
+    ' What CreateFile returns when it fails.
+    Public ReadOnly INVALID_HANDLE_VALUE As New IntPtr(-1)
 
     <StructLayout(LayoutKind.Sequential)>
     Public Structure OVERLAPPED
@@ -42,7 +44,7 @@ Module FileIOApiDeclarations
 
     Public Declare Auto Function CreateFile Lib "kernel32" (ByVal lpFileName As String, ByVal dwDesiredAccess As Integer, ByVal dwShareMode As Integer, ByVal lpSecurityAttributes As IntPtr, ByVal dwCreationDisposition As Integer, ByVal dwFlagsAndAttributes As Integer, ByVal hTemplateFile As IntPtr) As IntPtr
 
-    Public Declare Function ReadFile Lib "kernel32" (ByVal hFile As IntPtr, <[In], Out> ByVal lpBuffer() As Byte, ByVal nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, ByRef lpOverlapped As OVERLAPPED) As Integer
+    Public Declare Function ReadFile Lib "kernel32" (ByVal hFile As IntPtr, ByVal lpBuffer As IntPtr, ByVal nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, ByVal lpOverlapped As IntPtr) As Integer
 
     Public Declare Function WriteFile Lib "kernel32" (ByVal hFile As IntPtr, ByVal lpBuffer() As Byte, ByVal nNumberOfBytesToWrite As Integer, ByRef lpNumberOfBytesWritten As Integer, ByVal lpOverlapped As IntPtr) As Boolean
 

@@ -100,8 +100,9 @@ Public Class Form1
         timeout = My.Computer.Clock.TickCount + 1000
 
         ' DoEvents keeps the message loop running so that a pending Invoke from the transmit
-        ' thread can complete instead of blocking its exit.
-        While g_threadTransmit.ThreadState = Threading.ThreadState.Running
+        ' thread can complete instead of blocking its exit. IsAlive, not Running, so that a thread
+        ' that sleeps or waits is waited for as well.
+        While g_threadTransmit.IsAlive
 
             If (My.Computer.Clock.TickCount > timeout) Then
                 g_threadTransmit.Abort()
@@ -436,7 +437,9 @@ Public Class Form1
 
         tchartHum.Series.Clear()
         tchartTemp.Series.Clear()
-        g_DeviceInfoList.Clear()
+        ' A new list rather than Clear: a pass that the transmit thread is still finishing keeps
+        ' walking the old one.
+        g_DeviceInfoList = New ArrayList
         For i = 0 To Device_Manage.dgviewDevice.Rows.Count - 1
             Dim row As DataGridViewRow = Device_Manage.dgviewDevice.Rows(i)
             ' Only rows with column 0 ticked are logged. A row with an unknown type gets no column
@@ -514,7 +517,7 @@ Public Class Form1
             Me.Invoke(dl, SampleTime)
         Else
             ' The row count before adding equals the new row's index. It is used as the row's SN,
-            ' as the X of combined-sensor points, and by dgviewLog_Click to place the cursors.
+            ' as the X of every point, and by dgviewLog_Click to place the cursors.
             Dim XValue As Integer = dgviewLog.Rows.Count()
             Dim row As New DataGridViewRow
             Dim cell As DataGridViewCell
@@ -543,9 +546,9 @@ Public Class Form1
                                 ' The error flag is cleared once the gap-marking point is drawn,
                                 ' so only one point per gap gets the error colour.
                                 dev_info.errorflag = False
-                                Me.tchartTemp.Series.Item(dev_info.tempindex).Add(dev_info.values(0), SampleTime.ToLongTimeString, My.Settings.CLR_ERRORLINE)
+                                Me.tchartTemp.Series.Item(dev_info.tempindex).Add(XValue, dev_info.values(0), SampleTime.ToLongTimeString, My.Settings.CLR_ERRORLINE)
                             Else
-                                Me.tchartTemp.Series.Item(dev_info.tempindex).Add(dev_info.values(0), SampleTime.ToLongTimeString, dev_info.clr)
+                                Me.tchartTemp.Series.Item(dev_info.tempindex).Add(XValue, dev_info.values(0), SampleTime.ToLongTimeString, dev_info.clr)
                             End If
 
                             cell = New DataGridViewTextBoxCell
@@ -557,10 +560,10 @@ Public Class Form1
                         Case order.VALUE_TYPE.humidity
                             If dev_info.errorflag AndAlso My.Settings.CHK_ERRORLINE Then
                                 dev_info.errorflag = False
-                                Me.tchartHum.Series.Item(dev_info.humindex).Add(dev_info.values(0), SampleTime.ToLongTimeString, My.Settings.CLR_ERRORLINE)
+                                Me.tchartHum.Series.Item(dev_info.humindex).Add(XValue, dev_info.values(0), SampleTime.ToLongTimeString, My.Settings.CLR_ERRORLINE)
 
                             Else
-                                Me.tchartHum.Series.Item(dev_info.humindex).Add(dev_info.values(0), SampleTime.ToLongTimeString, dev_info.clr)
+                                Me.tchartHum.Series.Item(dev_info.humindex).Add(XValue, dev_info.values(0), SampleTime.ToLongTimeString, dev_info.clr)
                             End If
                             cell = New DataGridViewTextBoxCell
                             cell.Value = CSng(dev_info.values(0)).ToString("F2")
@@ -703,6 +706,8 @@ Public Class Form1
             Dim elapsed As TimeSpan
 
             Dim thistime As Date = Now
+            ' With no sensor to poll, the wait below counts from the start of the pass.
+            sendtime = thistime
 
             '遍历设备列表
             For Each dev_info As order.DeviceInfo In g_DeviceInfoList
@@ -784,9 +789,8 @@ Public Class Form1
             ' last sensor was polled.
             Dim keeptime As Long = My.Settings.KEEPALIVE_TIME * 1000
 
-            ' If the device list is empty, sendtime is still the default Date, so this wait ends
-            ' at once. g_ExitFlag is not checked here, so closing during this wait relies on the
-            ' one-second abort in FormClosing.
+            ' g_ExitFlag is not checked here, so closing during this wait relies on the one-second
+            ' abort in FormClosing.
             While True
                 Threading.Thread.Sleep(1)
                 elapsed = Now - sendtime
@@ -830,7 +834,7 @@ Public Class Form1
                     If label.Length > 0 Then
                         label += ","
                     End If
-                    label += dgviewLog.Columns.Item(i).HeaderText
+                    label += QuoteField(dgviewLog.Columns.Item(i).HeaderText)
                 Next
                 sw.WriteLine(label)
 
@@ -851,7 +855,7 @@ Public Class Form1
                         If label.Length > 0 Then
                             label += ","
                         End If
-                        label &= cell.Value
+                        label &= QuoteField(cell.Value)
                     Next
 
                     sw.WriteLine(label)
@@ -905,7 +909,7 @@ Public Class Form1
 
         '第二行列标题
         label = sr.ReadLine
-        labels = Split(label, ",", , CompareMethod.Binary)
+        labels = SplitFields(label)
         If labels.Length > 0 Then
             ReDim datatypes(labels.Length - 1)
             ReDim seriesIndexes(labels.Length - 1)
@@ -955,7 +959,7 @@ Public Class Form1
 
             If label.Length > 0 Then
 
-                labels = Split(label, ",", , CompareMethod.Binary)
+                labels = SplitFields(label)
                 If labels.Length > 0 Then
                     j = dgviewLog.Rows.Count
 

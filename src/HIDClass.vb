@@ -13,6 +13,7 @@ Public Class HIDClass
     Private MyDevicePathName As String
 
     Private InputReport_Overlapped As FileIOApiDeclarations.OVERLAPPED
+    Private InputReport_OverlappedMemory As IntPtr = IntPtr.Zero
     Private ReadHandle As IntPtr
     Private WriteHandle As IntPtr
 
@@ -29,10 +30,11 @@ Public Class HIDClass
 
     ''' <summary>
     ''' Releases the unmanaged handles when the object is collected without CloseHID having been
-    ''' called.
+    ''' called, and the OVERLAPPED that HID_InputReport hands to the kernel.
     ''' </summary>
-    Overloads Sub Finalize()
+    Protected Overrides Sub Finalize()
         CloseHID()
+        Marshal.FreeHGlobal(InputReport_OverlappedMemory)
     End Sub
 
     ''' <summary>
@@ -167,6 +169,8 @@ Public Class HIDClass
                 End If
 
                 If 0 < Capabilities.InputReportByteLength AndAlso ReturnOK Then
+                    ' The write alone is no success: a reply must come back.
+                    ReturnOK = False
                     If HID_InputReport(RecvBuffer, RecvTimeOut) > 0 Then
                         ReturnOK = True
                     End If
@@ -201,6 +205,7 @@ Public Class HIDClass
                 End If
 
                 If 0 < Capabilities.InputReportByteLength AndAlso ReturnOK Then
+                    ReturnOK = False
                     BytesRet = HID_InputReport(RecvBuffer, RecvTimeOut)
                     If 0 < BytesRet Then
                         RecvStr = BytesToFormatString(RecvBuffer, "X2", "", " ")
@@ -227,6 +232,7 @@ Public Class HIDClass
 
         Dim success As Boolean = False
         Dim returnValue As Integer
+        Dim PinnedInputBuffer As GCHandle
 
         ' Cleared first so that on timeout or failure the caller sees only zeros.
         Array.Clear(RecvBuffer, 0, RecvBuffer.Length)
@@ -238,8 +244,13 @@ Public Class HIDClass
             End If
             ' ReadHandle was opened with FILE_FLAG_OVERLAPPED, so ReadFile returns at once; only
             ' the wait below decides whether a report arrived. InputBuffer holds the full report
-            ' with the report ID in byte 0.
-            returnValue = FileIOApiDeclarations.ReadFile(ReadHandle, InputBuffer, Capabilities.InputReportByteLength, bytesRead, InputReport_Overlapped)
+            ' with the report ID in byte 0. The kernel fills it and the OVERLAPPED after ReadFile
+            ' has returned, so InputBuffer stays pinned until the wait is over (a timeout closes
+            ' the handles, which cancels the read), and the OVERLAPPED lies in unmanaged memory.
+            PinnedInputBuffer = GCHandle.Alloc(InputBuffer, GCHandleType.Pinned)
+            If InputReport_OverlappedMemory = IntPtr.Zero Then InputReport_OverlappedMemory = Marshal.AllocHGlobal(Marshal.SizeOf(InputReport_Overlapped))
+            Marshal.StructureToPtr(InputReport_Overlapped, InputReport_OverlappedMemory, False)
+            returnValue = FileIOApiDeclarations.ReadFile(ReadHandle, PinnedInputBuffer.AddrOfPinnedObject(), Capabilities.InputReportByteLength, bytesRead, InputReport_OverlappedMemory)
 
             returnValue = FileIOApiDeclarations.WaitForSingleObject(InputReport_Overlapped.hEvent, pTimeOut)
 
@@ -273,6 +284,8 @@ Public Class HIDClass
             End If
 
         Catch ex As Exception
+        Finally
+            If PinnedInputBuffer.IsAllocated Then PinnedInputBuffer.Free()
         End Try
         Return 0
 
@@ -394,12 +407,13 @@ Public Class HIDClass
         Dim NULL_HANDLE As IntPtr
         Try
 
-            ' The payload is cut to OutputReportByteLength - 1 bytes. OutputBuffer is not cleared,
-            ' so bytes past a short SendBuffer keep their values from the previous report.
+            ' The payload is cut to OutputReportByteLength - 1 bytes. OutputBuffer is cleared
+            ' first, so bytes past a short SendBuffer are sent as 0.
             BytesUsed = SendBuffer.Length
             If BytesUsed > Capabilities.OutputReportByteLength - 1 Then
                 BytesUsed = Capabilities.OutputReportByteLength - 1
             End If
+            Array.Clear(OutputBuffer, 0, OutputBuffer.Length)
             Array.Copy(SendBuffer, 0,
                         OutputBuffer,  ' first byte is report ID
                         1,
@@ -448,6 +462,7 @@ Public Class HIDClass
                 nBytesUsed = Capabilities.FeatureReportByteLength
             End If
             ' SendBuffer(0) must be the report ID; it is copied without any offset.
+            Array.Clear(FeatureReportBuffer, 0, FeatureReportBuffer.Length)
             Array.Copy(SendBuffer, FeatureReportBuffer, nBytesUsed)
 
             success = HidApiDeclarations.HidD_SetFeature(HIDHandle, FeatureReportBuffer(0),
@@ -473,6 +488,7 @@ Public Class HIDClass
                 nBytesUsed = Capabilities.OutputReportByteLength - 1
             End If
 
+            Array.Clear(OutputBuffer, 0, OutputBuffer.Length)
             Array.Copy(SendBuffer, 0,
                         OutputBuffer,  ' first byte is report ID
                         1, nBytesUsed)
@@ -563,17 +579,20 @@ Public Class HIDClass
 
                         If success Then
                             ' The first path with both IDs matching wins, and its handle stays
-                            ' open as HIDHandle. Handles to non-matching devices are closed.
+                            ' open as HIDHandle. Handles to non-matching devices are closed and
+                            ' cleared.
                             If (DeviceAttributes.VendorID = MyVendorID) And (DeviceAttributes.ProductID = MyProductID) Then
                                 DeviceDetected = True
                                 MyDevicePathName = DevicePathName(MemberIndex)
                             Else
                                 DeviceDetected = False
                                 success = FileIOApiDeclarations.CloseHandle(HIDHandle)
+                                HIDHandle = IntPtr.Zero
                             End If
                         Else
                             DeviceDetected = False
                             success = FileIOApiDeclarations.CloseHandle(HIDHandle)
+                            HIDHandle = IntPtr.Zero
                         End If
                     End If
                     ' The loop stops at the first match or after the last entry of DevicePathName.
@@ -595,7 +614,7 @@ Public Class HIDClass
                                             FileIOApiDeclarations.EFileAttributes.FILE_FLAG_OVERLAPPED,
                                             IntPtr.Zero)
 
-                If (ReadHandle = IntPtr.Zero) Then
+                If (ReadHandle = IntPtr.Zero Or ReadHandle = FileIOApiDeclarations.INVALID_HANDLE_VALUE) Then
                     ' Couldn't open the device.
                     DeviceDetected = False
                 Else

@@ -75,6 +75,26 @@ Module order
         visible
     End Enum
 
+    ''' <summary>
+    ''' Writes a field for a comma-separated line: one that holds a comma or starts with a double
+    ''' quote is put in double quotes, so that SplitFields reads it back whole.
+    ''' </summary>
+    Public Function QuoteField(ByVal field As Object) As String
+        Dim text As String = "" & field
+        If InStr(text, ",") > 0 OrElse Left(text, 1) = """" Then Return """" & Replace(text, """", """""") & """"
+        Return text
+    End Function
+
+    ''' <summary>
+    ''' Splits a line written with QuoteField into its fields.
+    ''' </summary>
+    Public Function SplitFields(ByVal line As String) As String()
+        Dim parser As New FileIO.TextFieldParser(New IO.StringReader(line))
+        parser.SetDelimiters(",")
+        parser.TrimWhiteSpace = False
+        Return parser.ReadFields()
+    End Function
+
     Public Enum VALUE_TYPE As Integer
         none
         temprature

@@ -81,7 +81,7 @@ Public Class Form1Tests
                 snAfterDel = String.Join(" ", d.dgviewDevice.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value))
                 WhenShown(Of AddItemDlg)(
                     Sub(a)
-                        a.tbName.Text = "Probe"
+                        a.tbName.Text = "Probe, north"
                         a.mtbUid.Text = "0A 0B 0C"
                         a.numChn.Value = 7
                         a.comboType.SelectedIndex = 2
@@ -105,7 +105,7 @@ Public Class Form1Tests
                         "True,2,Both,01 AB 0F,1,Temp & Hum,3,-16711936,False",
                         "False,3,Off,00 00 03,4,Temprature,1,-1,True",
                         "True,4,Gone,00 00 09,1,Temprature,1,-16777216,True",
-                        "True,5,Probe,0A 0B 0C,7,Humidity,2,-65536,True"}
+                        "True,5,""Probe, north"",0A 0B 0C,7,Humidity,2,-65536,True"}
         Assert.Equal(expected, IO.File.ReadAllLines(saved))
         Assert.Equal(expected, IO.File.ReadAllLines(DeviceListFile))
         Assert.Equal({False, True}, {form.tchartTemp.Series(1).Visible, form.tchartTemp.Series(0).Visible})
@@ -126,7 +126,7 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub AddRefusesAnEmptyNameAndStaysOpen()
+    Public Sub AddRefusesAnEmptyNameOrAnIncompleteOrNonHexUidAndStaysOpen()
         form = OpenForm1()
         Dim messages As New List(Of String), stayedOpen As Boolean, rows As Integer
         WhenShown(Of Device_Manage)(
@@ -137,6 +137,12 @@ Public Class Form1Tests
                         a.mtbUid.Text = "01 02 03"
                         AnswerMessage(messages)
                         a.OK_Button.PerformClick()
+                        a.tbName.Text = "Probe"
+                        For Each uid In {"01", "0G 02 03"}
+                            a.mtbUid.Text = uid
+                            AnswerMessage(messages)
+                            a.OK_Button.PerformClick()
+                        Next
                         stayedOpen = a.Visible
                         a.Cancel_Button.PerformClick()
                     End Sub)
@@ -145,21 +151,24 @@ Public Class Form1Tests
                 d.OK_Button.PerformClick()
             End Sub)
         form.tsbDevice.PerformClick()
-        Assert.Equal({"Name is invalid"}, messages)
+        Assert.Equal({"Name is invalid", "UID is invalid", "UID is invalid"}, messages)
         Assert.True(stayedOpen)
         Assert.Equal(5, rows)
     End Sub
 
     <Fact>
     Public Sub ClosingSavesTheSettingsAndEndsTheTransmitThread()
+        Settings.KEEPALIVE_TIME = 1
+        Settings.Save()
         form = OpenForm1()
         Dim transmit As Threading.Thread = Field(form, "g_threadTransmit")
+        form.btGo.PerformClick()
+        Pump(Function() form.dgviewLog.Rows.Count >= 1)
         Settings.SAMPLE_TIME = 42
         form.Close()
+        Assert.True(transmit.Join(100))
         Settings.Reload()
         Assert.Equal(42D, Settings.SAMPLE_TIME)
-        Pump(Function() Not transmit.IsAlive, 3000)
-        Assert.False(transmit.IsAlive)
     End Sub
 
     <Fact>
@@ -188,6 +197,26 @@ Public Class Form1Tests
         Pump(Function() form.dgviewLog.Rows.Count >= 1)
         form.btGo.PerformClick()
         Assert.Equal("0", Cells(form.dgviewLog.Rows(0))(0))
+        ' A silent gateway keeps a pass polling while Go is pressed to stop and to start again.
+        IO.File.WriteAllText(GatewayFile, "")
+        form.btGo.PerformClick()
+        Pump(Function() False, 1000)
+        form.btGo.PerformClick()
+        form.btGo.PerformClick()
+        Pump(Function() False, 2000)
+        form.btGo.PerformClick()
+        Assert.True(DirectCast(Field(form, "g_threadTransmit"), Threading.Thread).IsAlive)
+    End Sub
+
+    <Fact>
+    Public Sub GoWithEveryRowDisabledLogsOnePassEachKeepAliveTime()
+        Settings.KEEPALIVE_TIME = 1
+        Settings.Save()
+        form = OpenForm1(deviceList:=Devices.Replace("True,", "False,"))
+        form.btGo.PerformClick()
+        Pump(Function() False, 1500)
+        form.btGo.PerformClick()
+        Assert.InRange(form.dgviewLog.Rows.Count, 1, 2)
     End Sub
 
     <Fact>
@@ -205,30 +234,39 @@ Public Class Form1Tests
         Pump(Function() temp1.Points.Count >= 2)
         form.btGo.PerformClick()
         Assert.Equal("NULL", form.dgviewLog.Rows(0).Cells(2).Value)
+        Assert.Equal(1.0, temp1.Points(0).X)
         Assert.Equal({Color.Blue.ToArgb(), Color.Red.ToArgb()}, temp1.Points.Take(2).Select(Function(p) p.Color.ToArgb()))
     End Sub
 
     <Fact>
     Public Sub ASavedLogOpensWithItsRowsAndEachColumnOnItsOwnSeries()
-        form = OpenForm1()
+        form = OpenForm1(deviceList:=Devices.Replace(",Both,", ",""Both, north"","))
         Dim log = IO.Path.Combine(IO.Path.GetTempPath(), "log-test.csv")
-        Dim values = {({"0", "10:00:01", "21.25", "NULL", "25.5", "60.2", "DIS"}), ({"1", "10:00:02", "22", "40", "26", "61", "23"})}
-        IO.File.Delete(log)
-        For Each rowValues In values
-            Dim row = form.dgviewLog.Rows(form.dgviewLog.Rows.Add(rowValues))
-            For Each cell As DataGridViewCell In row.Cells
-                cell.Style.ForeColor = Color.FromArgb(-16744448 + cell.ColumnIndex)
+        Dim values = {({"0", "10:00:01", "21,25", "NULL", "25,5", "60,2", "DIS"}), ({"1", "10:00:02", "22", "40", "26", "61", "23"})}
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        ' Where the decimal separator is a comma, the logged values hold one.
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            IO.File.Delete(log)
+            For Each rowValues In values
+                Dim row = form.dgviewLog.Rows(form.dgviewLog.Rows.Add(rowValues))
+                For Each cell As DataGridViewCell In row.Cells
+                    cell.Style.ForeColor = Color.FromArgb(-16744448 + cell.ColumnIndex)
+                Next
             Next
-        Next
-        AnswerFileDialog(log)
-        form.tsbSave.PerformClick()
-        AnswerFileDialog(log)
-        form.tsbOpen.PerformClick()
-        Assert.Equal(values, form.dgviewLog.Rows.Cast(Of DataGridViewRow).Select(AddressOf Cells))
-        Assert.Equal(Color.Gray, form.dgviewLog.Rows(0).Cells(6).Style.BackColor)
-        Assert.Equal(-16744448 + 3, form.dgviewLog.Rows(1).Cells(3).Style.ForeColor.ToArgb())
-        Assert.Equal({"0:21.25 1:22", "0:25.5 1:26", "1:23"}, Points(form.tchartTemp))
-        Assert.Equal({"1:40", "0:60.2 1:61"}, Points(form.tchartHum))
+            AnswerFileDialog(log)
+            form.tsbSave.PerformClick()
+            AnswerFileDialog(log)
+            form.tsbOpen.PerformClick()
+            Assert.Equal(values, form.dgviewLog.Rows.Cast(Of DataGridViewRow).Select(AddressOf Cells))
+            Assert.Equal(Color.Gray, form.dgviewLog.Rows(0).Cells(6).Style.BackColor)
+            Assert.Equal(-16744448 + 3, form.dgviewLog.Rows(1).Cells(3).Style.ForeColor.ToArgb())
+            Assert.Equal("T_Both, north", form.dgviewLog.Columns(4).HeaderText)
+            Assert.Equal({"0:21,25 1:22", "0:25,5 1:26", "1:23"}, Points(form.tchartTemp))
+            Assert.Equal({"1:40", "0:60,2 1:61"}, Points(form.tchartHum))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>

@@ -28,9 +28,25 @@ Public Class HIDClassTests
         Return hid.BytesToFormatString(UidRequest(), "X2", "", " ").Trim()
     End Function
 
+    ' Opens the gateway and drops it without CloseHID; returns its read handle.
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)>
+    Private Shared Function OpenAndDrop() As IntPtr
+        Dim dropped As New HIDClass
+        dropped.OpenHID("2156", "c004")
+        Return Field(dropped, "ReadHandle")
+    End Function
+
     <Fact>
     Public Sub DetectsTheGatewayOnlyWhilePluggedIn()
-        Assert.False(New HIDClass().OpenHID("2156", "c005"))
+        Dim other As New HIDClass, reply(20) As Byte
+        Assert.False(other.OpenHID("2156", "c005"))
+        Assert.True(hid.HID_DataTransfer(UidRequest(), reply, 500))
+        other.CloseHID()
+        Assert.True(hid.HID_DataTransfer(UidRequest(), reply, 500))
+        Dim handle = OpenAndDrop()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Assert.False(FileIOApiDeclarations.CloseHandle(handle))
         IO.File.Delete(GatewayFile)
         Assert.False(hid.CheckDeviceDetected(True))
         IO.File.WriteAllText(GatewayFile, Gateway)
@@ -49,6 +65,9 @@ Public Class HIDClassTests
         Assert.Equal("07", text.Substring(3, 2))
         Assert.Equal("EF 12 34 56", text.Substring(21, 11))
         Assert.False(hid.HID_StringTransfer("B0 XY", text, 500))
+        IO.File.WriteAllText(GatewayFile, "")
+        Assert.False(hid.HID_DataTransfer(UidRequest(), reply, 100))
+        Assert.False(hid.HID_StringTransfer(UidRequestText(), text, 100))
     End Sub
 
     <Fact>
@@ -70,7 +89,7 @@ Public Class HIDClassTests
         Assert.Equal(65, hid.HID_InFeatureReport(report))
         Assert.Equal(New Byte() {0, 1, 2, 3, 0}, report.Take(5).ToArray())
         Assert.True(hid.HID_OutFeatureReportString("00 09 08"))
-        Assert.StartsWith("00 09 08 03 00 ", hid.HID_InFeatureReportString())
+        Assert.StartsWith("00 09 08 00 00 ", hid.HID_InFeatureReportString())
     End Sub
 
     <Fact>

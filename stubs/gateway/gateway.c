@@ -4,7 +4,8 @@
  *
  * The gateway is plugged in while the file named by $RF2410U_DEVICE exists. Its first line is the
  * gateway UID ("12 34 56"), then one sensor per line: "UID,channel,type[,r1[,r2[,r3]]]", e.g.
- * "01 AB 0F,1,3,25.5,60.2,0". The file is read afresh for every frame.
+ * "01 AB 0F,1,3,25.5,60.2,0". An empty file is a gateway that answers nothing. The file is read
+ * afresh for every frame.
  * All state lives here, once, under one mutex: libkernel32.so is built from this file, and
  * libhid.so and libsetupapi.so are empty shims that depend on it. */
 #define _POSIX_C_SOURCE 200809L
@@ -83,13 +84,15 @@ static FILE *open_gateway(void) { const char *p = getenv("RF2410U_DEVICE"); retu
 static int plugged(void) { const char *p = getenv("RF2410U_DEVICE"); return p && access(p, F_OK) == 0; }
 static int dev_ok(HANDLE h) { return get(h, DEVICE) && plugged(); }
 
-/* Reads the gateway UID from the first line of the open gateway file. */
-static void read_uid(FILE *fp, uint8_t g[3])
+/* Reads the gateway UID from the first line of the open gateway file; 0 if it has none. */
+static int read_uid(FILE *fp, uint8_t g[3])
 {
     char line[256];
     unsigned u[3] = { 0, 0, 0 };
-    if (fgets(line, sizeof line, fp)) sscanf(line, "%x %x %x", &u[0], &u[1], &u[2]);
+    int got = fgets(line, sizeof line, fp) != NULL;
+    if (got) sscanf(line, "%x %x %x", &u[0], &u[1], &u[2]);
     for (int i = 0; i < 3; i++) g[i] = (uint8_t)u[i];
+    return got;
 }
 
 /* Form1.CalculateChecksum with byte 0 taken as 0: the low byte of NOT the sum. */
@@ -108,14 +111,15 @@ static void put_be(uint8_t *p, float f)
 }
 
 /* The gateway: answers one request frame and keeps the reply as the pending input report.
- * Returns 0 (no reply) when unplugged. Called with mu held. */
+ * Returns 0 (write fails) when unplugged; an empty gateway file takes the frame and answers
+ * nothing. Called with mu held. */
 static int gateway(const uint8_t *req)
 {
     uint8_t r[FRAME_LEN] = { 0 }, g[3];
     char line[256];
     FILE *fp = open_gateway();
     if (!fp) return 0;
-    read_uid(fp, g);
+    if (!read_uid(fp, g)) { fclose(fp); return 1; }
     memcpy(r + 1, req + 1, 5); /* sn, uid0-uid2, chn */
     r[7] = 0xE0;               /* bad checksum, unknown sensor or command */
     if (checksum(req) == req[0] && req[7] == 0xB0) {
