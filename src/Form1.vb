@@ -13,12 +13,12 @@ Public Class Form1
     ''' the UID, byte 5 the channel, byte 6 the parameter count, byte 7 the command, and bytes 8
     ''' onward the parameters.
     ''' </summary>
-    Private g_SendBuff(20) As Byte          '发送缓冲区
+    Private g_SendBuff(order.PC_PACKET_LEN - 1) As Byte          '发送缓冲区
     ''' <summary>
     ''' The reply uses the same layout. Byte 1 echoes the sequence number, byte 7 is the status
     ''' returned to callers, and bytes 8 onward carry the data.
     ''' </summary>
-    Private g_RecvBuff(20) As Byte          '接受缓冲区
+    Private g_RecvBuff(order.PC_PACKET_LEN - 1) As Byte          '接受缓冲区
     ''' <summary>
     ''' The order of this list must match the order of the sensor columns in the log, because rows
     ''' are filled by walking it.
@@ -135,15 +135,14 @@ Public Class Form1
             If g_DeviceConnect Then
                 If Not Me.g_UIDValid Then
                     '获取设备UID
-                    Dim command As Byte = 176
-                    Dim ret = SendCommandToMaster(command, Nothing)
+                    Dim ret = SendCommandToMaster(order.CMD.getuid, Nothing)
                     ' Only status &HEF is taken as carrying the UID. Otherwise it is retried on
                     ' the next check.
-                    If ret = &HEF Then
+                    If ret = order.RES.ack Then
                         Me.g_UIDValid = True
                         ' Reply bytes 8 to 10 are shown as six hex digits. For example, 01 AB 0F
                         ' shows as "SN: 01AB0F".
-                        Me.tslDeviceUID.Text = "SN: " & g_RecvBuff(8).ToString("X2") & g_RecvBuff(9).ToString("X2") & g_RecvBuff(10).ToString("X2")
+                        Me.tslDeviceUID.Text = "SN: " & g_RecvBuff(order.FMT.p0).ToString("X2") & g_RecvBuff(order.FMT.p1).ToString("X2") & g_RecvBuff(order.FMT.p2).ToString("X2")
                     End If
                 End If
 
@@ -314,24 +313,24 @@ Public Class Form1
         Dim ret As Boolean
 
         Array.Clear(g_SendBuff, 0, g_SendBuff.Length)
-        g_SendBuff(1) = g_SendSn
+        g_SendBuff(order.FMT.sn) = g_SendSn
         g_SendSn += 1
         If g_SendSn > 255 Then
             g_SendSn = 0
         End If
 
-        g_SendBuff(7) = cmd
+        g_SendBuff(order.FMT.cmd) = cmd
         If param IsNot Nothing Then
             ' Byte 6 holds the parameter count and the parameters start at byte 8. The buffer ends
             ' at byte 20, so at most 13 parameter bytes fit before Array.Copy throws.
-            g_SendBuff(6) = param.Length()
-            Array.Copy(param, 0, g_SendBuff, 8, param.Length())
+            g_SendBuff(order.FMT.len) = param.Length()
+            Array.Copy(param, 0, g_SendBuff, order.FMT.p0, param.Length())
         End If
 
         '校验在最后打开，因为上边拷贝参数时可能数据过长，导致将校验覆盖。
-        g_SendBuff(0) = 0
+        g_SendBuff(order.FMT.chksum) = 0
         '计算校验和
-        g_SendBuff(0) = CalculateChecksum(g_SendBuff)
+        g_SendBuff(order.FMT.chksum) = CalculateChecksum(g_SendBuff)
         retry = 0
 
         Do
@@ -339,15 +338,15 @@ Public Class Form1
             If ret Then
                 ' Only a reply that echoes this frame's sequence number is accepted, so stale
                 ' replies from earlier attempts are ignored.
-                If g_RecvBuff(1) = g_SendBuff(1) Then
-                    Return g_RecvBuff(7)
+                If g_RecvBuff(order.FMT.sn) = g_SendBuff(order.FMT.sn) Then
+                    Return g_RecvBuff(order.FMT.cmd)
                 End If
             End If
             retry += 1
         Loop While retry < 3
         ' After three failed attempts of up to 500 ms each, the function returns &HE0 as the
         ' status.
-        Return &HE0
+        Return order.RES.err
     End Function
 
     Private Function SendCommandToDevice(ByVal uid() As Byte, ByVal chn As Byte, ByVal command As Byte, ByVal param() As Byte) As Byte
@@ -356,27 +355,27 @@ Public Class Form1
         Dim ret As Boolean
 
         Array.Clear(g_SendBuff, 0, g_SendBuff.Length)
-        g_SendBuff(1) = g_SendSn
+        g_SendBuff(order.FMT.sn) = g_SendSn
         g_SendSn += 1
         If g_SendSn > 255 Then
             g_SendSn = 0
         End If
 
-        g_SendBuff(2) = uid(0)
-        g_SendBuff(3) = uid(1)
-        g_SendBuff(4) = uid(2)
-        g_SendBuff(5) = chn
-        g_SendBuff(7) = command
+        g_SendBuff(order.FMT.uid0) = uid(0)
+        g_SendBuff(order.FMT.uid1) = uid(1)
+        g_SendBuff(order.FMT.uid2) = uid(2)
+        g_SendBuff(order.FMT.chn) = chn
+        g_SendBuff(order.FMT.cmd) = command
         If param IsNot Nothing Then
-            g_SendBuff(6) = param.Length()
-            Array.Copy(param, 0, g_SendBuff, 8, param.Length())
+            g_SendBuff(order.FMT.len) = param.Length()
+            Array.Copy(param, 0, g_SendBuff, order.FMT.p0, param.Length())
         End If
 
         '校验在最后打开，因为上边拷贝参数时可能数据过长，导致将校验覆盖。
 
-        g_SendBuff(0) = 0
+        g_SendBuff(order.FMT.chksum) = 0
         '计算校验和
-        g_SendBuff(0) = CalculateChecksum(g_SendBuff)
+        g_SendBuff(order.FMT.chksum) = CalculateChecksum(g_SendBuff)
         retry = 0
 
         Do
@@ -387,15 +386,15 @@ Public Class Form1
             If ret Then
                 ' The reply must echo both the sequence number and all three UID bytes, so an
                 ' answer from another sensor is not taken for this one.
-                If g_RecvBuff(1) = g_SendBuff(1) AndAlso g_RecvBuff(2) = g_SendBuff(2) AndAlso g_RecvBuff(3) = g_SendBuff(3) AndAlso g_RecvBuff(4) = g_SendBuff(4) Then
-                    Return g_RecvBuff(7)
+                If g_RecvBuff(order.FMT.sn) = g_SendBuff(order.FMT.sn) AndAlso g_RecvBuff(order.FMT.uid0) = g_SendBuff(order.FMT.uid0) AndAlso g_RecvBuff(order.FMT.uid1) = g_SendBuff(order.FMT.uid1) AndAlso g_RecvBuff(order.FMT.uid2) = g_SendBuff(order.FMT.uid2) Then
+                    Return g_RecvBuff(order.FMT.cmd)
                 End If
             End If
             retry += 1
         Loop While retry < 3
         ' After three failed attempts of up to 500 ms each, the function returns &HE0 as the
         ' status.
-        Return &HE0
+        Return order.RES.err
     End Function
 
     ''' <summary>
@@ -717,22 +716,22 @@ Public Class Form1
                 End If
 
                 '向数据采集器发送状态查询命令
-                ret = SendCommandToDevice(dev_info.uid, dev_info.chn, &HC0, New Byte() {My.Settings.SAMPLE_TIME, My.Settings.KEEPALIVE_TIME})
+                ret = SendCommandToDevice(dev_info.uid, dev_info.chn, order.CMD.query, New Byte() {My.Settings.SAMPLE_TIME, My.Settings.KEEPALIVE_TIME})
                 sendtime = Now
                 ' The valid flag is cleared before each poll so a failed poll never re-logs the
                 ' previous reading.
                 dev_info.valuevalid = False
 
                 Select Case ret
-                    Case &HA0
+                    Case order.RES.keepalive
                         ' This status refreshes LatestUpdate without a value. The row then shows
                         ' NULL rather than DIS.
                         dev_info.LatestUpdate = thistime
-                    Case &HA1
+                    Case order.RES.report
                         dev_info.LatestUpdate = thistime
                         ' If reply byte 8 does not match the configured type, no value is taken.
                         ' LatestUpdate is still refreshed, so the log shows NULL.
-                        If g_RecvBuff(8) = dev_info.type Then
+                        If g_RecvBuff(order.FMT.p0) = dev_info.type Then
                             dev_info.valuevalid = True
                             Select Case dev_info.type
                                 Case order.VALUE_TYPE.temprature
@@ -740,35 +739,35 @@ Public Class Form1
                                     ' first, at bytes 9 to 12, so the bytes are reversed before
                                     ' the little-endian BitConverter reads them. For example, 41
                                     ' C8 00 00 becomes 25.0.
-                                    buff(0) = g_RecvBuff(12)
-                                    buff(1) = g_RecvBuff(11)
-                                    buff(2) = g_RecvBuff(10)
-                                    buff(3) = g_RecvBuff(9)
+                                    buff(0) = g_RecvBuff(order.FMT.p4)
+                                    buff(1) = g_RecvBuff(order.FMT.p3)
+                                    buff(2) = g_RecvBuff(order.FMT.p2)
+                                    buff(3) = g_RecvBuff(order.FMT.p1)
                                     dev_info.values(0) = BitConverter.ToSingle(buff, 0)
                                 Case order.VALUE_TYPE.humidity
-                                    buff(0) = g_RecvBuff(12)
-                                    buff(1) = g_RecvBuff(11)
-                                    buff(2) = g_RecvBuff(10)
-                                    buff(3) = g_RecvBuff(9)
+                                    buff(0) = g_RecvBuff(order.FMT.p4)
+                                    buff(1) = g_RecvBuff(order.FMT.p3)
+                                    buff(2) = g_RecvBuff(order.FMT.p2)
+                                    buff(3) = g_RecvBuff(order.FMT.p1)
                                     dev_info.values(0) = BitConverter.ToSingle(buff, 0)
                                 Case order.VALUE_TYPE.tempandhum
-                                    buff(0) = g_RecvBuff(12)
-                                    buff(1) = g_RecvBuff(11)
-                                    buff(2) = g_RecvBuff(10)
-                                    buff(3) = g_RecvBuff(9)
+                                    buff(0) = g_RecvBuff(order.FMT.p4)
+                                    buff(1) = g_RecvBuff(order.FMT.p3)
+                                    buff(2) = g_RecvBuff(order.FMT.p2)
+                                    buff(3) = g_RecvBuff(order.FMT.p1)
                                     dev_info.values(0) = BitConverter.ToSingle(buff, 0)
                                     ' For a combined sensor, humidity follows at bytes 13 to 16
                                     ' and a third float at bytes 17 to 20. Each is reversed the
                                     ' same way.
-                                    buff(0) = g_RecvBuff(16)
-                                    buff(1) = g_RecvBuff(15)
-                                    buff(2) = g_RecvBuff(14)
-                                    buff(3) = g_RecvBuff(13)
+                                    buff(0) = g_RecvBuff(order.FMT.p8)
+                                    buff(1) = g_RecvBuff(order.FMT.p7)
+                                    buff(2) = g_RecvBuff(order.FMT.p6)
+                                    buff(3) = g_RecvBuff(order.FMT.p5)
                                     dev_info.values(1) = BitConverter.ToSingle(buff, 0)
-                                    buff(0) = g_RecvBuff(20)
-                                    buff(1) = g_RecvBuff(19)
-                                    buff(2) = g_RecvBuff(18)
-                                    buff(3) = g_RecvBuff(17)
+                                    buff(0) = g_RecvBuff(order.FMT.p12)
+                                    buff(1) = g_RecvBuff(order.FMT.p11)
+                                    buff(2) = g_RecvBuff(order.FMT.p10)
+                                    buff(3) = g_RecvBuff(order.FMT.p9)
                                     dev_info.values(2) = BitConverter.ToSingle(buff, 0)
                             End Select
                         End If
