@@ -75,7 +75,7 @@ Public Class Device_Manage
             Dim i As Integer
             ' Renumbers SN so it stays 1..n after a removal.
             For i = 0 To dgviewDevice.Rows.Count - 1
-                dgviewDevice.Rows(i).Cells(1).Value = i + 1
+                dgviewDevice.Rows(i).Cells(order.ItemOrder.sn).Value = i + 1
             Next
 
         End If
@@ -160,17 +160,17 @@ Public Class Device_Manage
         Dim str As String = ""
 
         For Each drw As DataGridViewRow In dgviewDevice.Rows
-            str = drw.Cells.Item(0).Value
-            str &= "," & drw.Cells.Item(1).Value
-            str &= "," & QuoteField(drw.Cells.Item(2).Value)
-            str &= "," & drw.Cells.Item(3).Value
-            str &= "," & drw.Cells.Item(4).Value
-            str &= "," & QuoteField(drw.Cells.Item(5).Value)
-            str &= "," & drw.Cells.Item(5).Tag
+            str = drw.Cells.Item(order.ItemOrder.chk).Value
+            str &= "," & drw.Cells.Item(order.ItemOrder.sn).Value
+            str &= "," & QuoteField(drw.Cells.Item(order.ItemOrder.name).Value)
+            str &= "," & drw.Cells.Item(order.ItemOrder.uid).Value
+            str &= "," & drw.Cells.Item(order.ItemOrder.chn).Value
+            str &= "," & QuoteField(drw.Cells.Item(order.ItemOrder.type).Value)
+            str &= "," & drw.Cells.Item(order.ItemOrder.type).Tag
             ' Colour is stored only as a signed ARGB integer, which Load turns back with
             ' Color.FromArgb. For example, White is written as -1.
-            str += "," & drw.Cells.Item(6).Style.BackColor.ToArgb()
-            str &= "," & drw.Cells.Item(7).Value
+            str += "," & drw.Cells.Item(order.ItemOrder.color).Style.BackColor.ToArgb()
+            str &= "," & drw.Cells.Item(order.ItemOrder.visible).Value
 
             sw.WriteLine(str)
         Next

@@ -407,8 +407,8 @@ Public Class Form1
 
         '获取设备可见性状态
         For Each row As DataGridViewRow In Device_Manage.dgviewDevice.Rows
-            title = row.Cells(2).Value
-            visible = row.Cells(7).Value
+            title = row.Cells(order.ItemOrder.name).Value
+            visible = row.Cells(order.ItemOrder.visible).Value
 
             For Each series As Steema.TeeChart.Styles.Series In tchartTemp.Series
                 If series.Title = title Then
@@ -443,57 +443,57 @@ Public Class Form1
             Dim row As DataGridViewRow = Device_Manage.dgviewDevice.Rows(i)
             ' Only rows with column 0 ticked are logged. A row with an unknown type gets no column
             ' or series but is still added to the list.
-            If row.Cells(0).Value = True Then
+            If row.Cells(order.ItemOrder.chk).Value = True Then
                 Dim dev_info As New order.DeviceInfo
-                Select Case row.Cells(5).Tag
+                Select Case row.Cells(order.ItemOrder.type).Tag
                     Case order.VALUE_TYPE.temprature
-                        dgviewLog.Columns.Add("col", "T_" & row.Cells(2).Value)
+                        dgviewLog.Columns.Add("col", "T_" & row.Cells(order.ItemOrder.name).Value)
                         Dim series As Steema.TeeChart.Styles.Line = tchartTemp.Series.Add(New Steema.TeeChart.Styles.Line)
-                        series.Title = row.Cells(2).Value
+                        series.Title = row.Cells(order.ItemOrder.name).Value
                         series.ColorEach = True
-                        series.Color = row.Cells(6).Style.BackColor
+                        series.Color = row.Cells(order.ItemOrder.color).Style.BackColor
                         series.LinePen.Width = 2
                         ' The series list was cleared above, so Count - 1 is this series'
                         ' position. It is stored so each reading reaches its own series.
                         dev_info.tempindex = tchartTemp.Series.Count - 1
                     Case order.VALUE_TYPE.humidity
-                        dgviewLog.Columns.Add("col", "H_" & row.Cells(2).Value)
+                        dgviewLog.Columns.Add("col", "H_" & row.Cells(order.ItemOrder.name).Value)
                         Dim series As Steema.TeeChart.Styles.Line = tchartHum.Series.Add(New Steema.TeeChart.Styles.Line)
-                        series.Title = row.Cells(2).Value
+                        series.Title = row.Cells(order.ItemOrder.name).Value
                         series.ColorEach = True
-                        series.Color = row.Cells(6).Style.BackColor
+                        series.Color = row.Cells(order.ItemOrder.color).Style.BackColor
                         series.LinePen.Width = 2
                         dev_info.humindex = tchartHum.Series.Count - 1
                     Case order.VALUE_TYPE.tempandhum
-                        dgviewLog.Columns.Add("col", "T_" & row.Cells(2).Value)
-                        dgviewLog.Columns.Add("col", "H_" & row.Cells(2).Value)
+                        dgviewLog.Columns.Add("col", "T_" & row.Cells(order.ItemOrder.name).Value)
+                        dgviewLog.Columns.Add("col", "H_" & row.Cells(order.ItemOrder.name).Value)
                         Dim series As Steema.TeeChart.Styles.Line = tchartHum.Series.Add(New Steema.TeeChart.Styles.Line)
-                        series.Title = row.Cells(2).Value
+                        series.Title = row.Cells(order.ItemOrder.name).Value
                         series.ColorEach = True
-                        series.Color = row.Cells(6).Style.BackColor
+                        series.Color = row.Cells(order.ItemOrder.color).Style.BackColor
                         series.LinePen.Width = 2
                         dev_info.humindex = tchartHum.Series.Count - 1
 
                         series = tchartTemp.Series.Add(New Steema.TeeChart.Styles.Line)
-                        series.Title = row.Cells(2).Value
+                        series.Title = row.Cells(order.ItemOrder.name).Value
                         series.ColorEach = True
-                        series.Color = row.Cells(6).Style.BackColor
+                        series.Color = row.Cells(order.ItemOrder.color).Style.BackColor
                         series.LinePen.Width = 2
                         dev_info.tempindex = tchartTemp.Series.Count - 1
                     Case Else
                 End Select
 
-                dev_info.sn = row.Cells(1).Value
+                dev_info.sn = row.Cells(order.ItemOrder.sn).Value
                 ' Column 3 holds the UID as three space-separated hex bytes. For example, "01 AB
                 ' 0F" becomes &H01, &HAB, &H0F. Fewer than three parts throws.
-                Dim uid() As String = Split(row.Cells(3).Value, " ", , CompareMethod.Binary)
+                Dim uid() As String = Split(row.Cells(order.ItemOrder.uid).Value, " ", , CompareMethod.Binary)
                 dev_info.uid(0) = CByte("&h" & uid(0))
                 dev_info.uid(1) = CByte("&h" & uid(1))
                 dev_info.uid(2) = CByte("&h" & uid(2))
-                dev_info.chn = row.Cells(4).Value
-                dev_info.name = row.Cells(2).Value
-                dev_info.type = row.Cells(5).Tag
-                dev_info.clr = row.Cells(6).Style.BackColor
+                dev_info.chn = row.Cells(order.ItemOrder.chn).Value
+                dev_info.name = row.Cells(order.ItemOrder.name).Value
+                dev_info.type = row.Cells(order.ItemOrder.type).Tag
+                dev_info.clr = row.Cells(order.ItemOrder.color).Style.BackColor
                 dev_info.valuevalid = False
                 g_DeviceInfoList.Add(dev_info)
             End If
@@ -920,13 +920,13 @@ Public Class Form1
                 If i > 1 Then
                     test = Strings.Left(labels(i), 1)
                     If test = "H" Then
-                        datatypes(i) = 2
+                        datatypes(i) = order.VALUE_TYPE.humidity
                         series = tchartHum.Series.Add(New Steema.TeeChart.Styles.Line)
                         series.ColorEach = False
                         series.Color = clrs(i)
                         seriesIndexes(i) = tchartHum.Series.Count - 1
                     ElseIf test = "T" Then
-                        datatypes(i) = 1
+                        datatypes(i) = order.VALUE_TYPE.temprature
                         series = tchartTemp.Series.Add(New Steema.TeeChart.Styles.Line)
                         series.ColorEach = False
                         series.Color = clrs(i)
@@ -984,7 +984,7 @@ Public Class Form1
                         If i > 1 Then
                             seriesIndex = seriesIndexes(i)
                             Select Case datatypes(i)
-                                Case 1
+                                Case order.VALUE_TYPE.temprature
                                     ' NULL and DIS add no point but set the flag, so the next
                                     ' numeric value is drawn in the error-line colour.
                                     If labels(i) <> "NULL" AndAlso labels(i) <> "DIS" Then
@@ -999,7 +999,7 @@ Public Class Form1
                                     Else
                                         protemp = True
                                     End If
-                                Case 2
+                                Case order.VALUE_TYPE.humidity
                                     If labels(i) <> "NULL" AndAlso labels(i) <> "DIS" Then
                                         If prohum AndAlso My.Settings.CHK_ERRORLINE Then
                                             prohum = False
@@ -1010,7 +1010,7 @@ Public Class Form1
                                     Else
                                         prohum = True
                                     End If
-                                Case 3
+                                Case order.VALUE_TYPE.tempandhum
 
                             End Select
                         End If
