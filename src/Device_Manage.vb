@@ -26,41 +26,41 @@ Public Class Device_Manage
             ' Cells must be added in grid column order: Enable, SN, Name, UID, Channel, Type,
             ' Color, Visible.
             cell = New DataGridViewCheckBoxCell
-            CType(cell, DataGridViewCheckBoxCell).Value = True
+            cell.Value = True
             datarow.Cells.Add(cell)
 
             cell = New DataGridViewTextBoxCell
             ' SN is 1-based. With 2 rows already present, the new row gets SN 3 and the default
             ' name "Name2".
-            CType(cell, DataGridViewTextBoxCell).Value = dgviewDevice.Rows.Count + 1
+            cell.Value = dgviewDevice.Rows.Count + 1
             datarow.Cells.Add(cell)
 
             cell = New DataGridViewTextBoxCell
-            CType(cell, DataGridViewTextBoxCell).Value = AddItemDlg.tbName.Text
+            cell.Value = AddItemDlg.tbName.Text
             datarow.Cells.Add(cell)
 
             cell = New DataGridViewTextBoxCell
-            CType(cell, DataGridViewTextBoxCell).Value = AddItemDlg.mtbUid.Text
+            cell.Value = AddItemDlg.mtbUid.Text
             datarow.Cells.Add(cell)
 
             cell = New DataGridViewTextBoxCell
-            CType(cell, DataGridViewTextBoxCell).Value = AddItemDlg.numChn.Value
+            cell.Value = AddItemDlg.numChn.Value
             datarow.Cells.Add(cell)
 
             cell = New DataGridViewTextBoxCell
-            CType(cell, DataGridViewTextBoxCell).Value = AddItemDlg.comboType.Text
+            cell.Value = AddItemDlg.comboType.Text
             ' The Tag keeps the type combo index and is saved as its own field. After a load it
             ' holds the index as a string.
-            CType(cell, DataGridViewTextBoxCell).Tag = AddItemDlg.comboType.SelectedIndex
+            cell.Tag = AddItemDlg.comboType.SelectedIndex
             datarow.Cells.Add(cell)
 
             cell = New DataGridViewTextBoxCell
             ' The colour cell has no value. The colour exists only in its BackColor.
-            CType(cell, DataGridViewTextBoxCell).Style.BackColor = AddItemDlg.lblColor.BackColor
+            cell.Style.BackColor = AddItemDlg.lblColor.BackColor
             datarow.Cells.Add(cell)
 
             cell = New DataGridViewCheckBoxCell
-            CType(cell, DataGridViewCheckBoxCell).Value = True
+            cell.Value = True
             datarow.Cells.Add(cell)
 
             dgviewDevice.Rows.Add(datarow)
@@ -109,36 +109,36 @@ Public Class Device_Manage
                 Dim cell As DataGridViewCell
 
                 cell = New DataGridViewCheckBoxCell
-                CType(cell, DataGridViewCheckBoxCell).Value = CBool(arStr(0))
+                cell.Value = CBool(arStr(0))
                 dr.Cells.Add(cell)
 
                 cell = New DataGridViewTextBoxCell
-                CType(cell, DataGridViewTextBoxCell).Value = arStr(1)
+                cell.Value = arStr(1)
                 dr.Cells.Add(cell)
 
                 cell = New DataGridViewTextBoxCell
-                CType(cell, DataGridViewTextBoxCell).Value = arStr(2)
+                cell.Value = arStr(2)
                 dr.Cells.Add(cell)
 
                 cell = New DataGridViewTextBoxCell
-                CType(cell, DataGridViewTextBoxCell).Value = arStr(3)
+                cell.Value = arStr(3)
                 dr.Cells.Add(cell)
 
                 cell = New DataGridViewTextBoxCell
-                CType(cell, DataGridViewTextBoxCell).Value = arStr(4)
+                cell.Value = arStr(4)
                 dr.Cells.Add(cell)
 
                 cell = New DataGridViewTextBoxCell
-                CType(cell, DataGridViewTextBoxCell).Value = arStr(5)
-                CType(cell, DataGridViewTextBoxCell).Tag = arStr(6)
+                cell.Value = arStr(5)
+                cell.Tag = arStr(6)
                 dr.Cells.Add(cell)
 
                 cell = New DataGridViewTextBoxCell
-                CType(cell, DataGridViewTextBoxCell).Style.BackColor = Drawing.Color.FromArgb(CInt(arStr(7)))
+                cell.Style.BackColor = Drawing.Color.FromArgb(CInt(arStr(7)))
                 dr.Cells.Add(cell)
 
                 cell = New DataGridViewCheckBoxCell
-                CType(cell, DataGridViewCheckBoxCell).Value = CBool(arStr(8))
+                cell.Value = CBool(arStr(8))
                 dr.Cells.Add(cell)
 
                 dgviewDevice.Rows.Add(dr)
