@@ -17,13 +17,6 @@ Module FileIOApiDeclarations
         Public hEvent As IntPtr
     End Structure
 
-    <StructLayout(LayoutKind.Sequential)>
-    Public Structure SECURITY_ATTRIBUTES
-        Public nLength As Integer
-        Public lpSecurityDescriptor As Integer
-        Public bInheritHandle As Integer
-    End Structure
-
     Public Enum EFileAccess As Integer
         GENERIC_READ = &H80000000
         GENERIC_WRITE = &H40000000

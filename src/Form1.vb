@@ -889,7 +889,7 @@ Public Class Form1
 
         Dim sr As New System.IO.StreamReader(dialog.FileName, System.Text.Encoding.Default)
         Dim label As String, labels() As String, i As Integer
-        Dim clrs() As Color = Nothing, clr As Color
+        Dim clrs() As Color = Nothing
         Dim datatypes() As Byte = Nothing
         Dim series As Steema.TeeChart.Styles.Line
         Dim prohum, protemp As Boolean, j As Integer, seriesIndex As Integer

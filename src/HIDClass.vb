@@ -158,7 +158,6 @@ Public Class HIDClass
         '   局限性：可能读到别人的输入数据
         '
         Dim ReturnOK As Boolean = False
-        Dim BytesRet As Integer = 0
         Try
             If CheckDeviceDetected() Then
 
@@ -401,7 +400,6 @@ Public Class HIDClass
         '   第一个字节为报告ID，如果没有ID，则用0
         '
         Dim BytesUsed As Integer
-        Dim Overlapped As New FileIOApiDeclarations.OVERLAPPED
         Dim success As Boolean = False
 
         Dim NULL_HANDLE As IntPtr
@@ -540,26 +538,17 @@ Public Class HIDClass
     End Sub
 
     Public Function FindTheHid() As Boolean
-        Dim DeviceInfoString As String
         Dim MemberIndex As Integer
 
         Dim DevicePathName(127) As String
-        Dim SecurityAttributes As FileIOApiDeclarations.SECURITY_ATTRIBUTES
         Dim myGuid As Guid
-        Dim NoMoreItems As Boolean
         Dim success As Boolean
         Try
             myGuid = Guid.Empty
-            NoMoreItems = False
             DeviceDetected = False
-
-            SecurityAttributes.lpSecurityDescriptor = 0
-            SecurityAttributes.bInheritHandle = -1
-            SecurityAttributes.nLength = Len(SecurityAttributes)
 
             ' Get the device interface GUID for HID devices.
             HidApiDeclarations.HidD_GetHidGuid(myGuid)
-            DeviceInfoString = myGuid.ToString()
 
             success = FindDeviceFromGuid(myGuid, DevicePathName)
             If success Then
@@ -658,19 +647,15 @@ Public Class HIDClass
 
     Friend Function GetDeviceCapabilities(hidHandle As IntPtr) As HidApiDeclarations.HIDP_CAPS
         '   取指定的HID设备
-        Dim PreparsedData As Byte() = New Byte(29) {}
         Dim PreparsedDataPointer As IntPtr = IntPtr.Zero
-        Dim base64String As String
         Dim MyHidP_STATUS As Integer
         Dim success As Boolean
-        Dim WildChar() As Byte = New Byte(1023) {}
 
         Try
             '
             '   为每个容器对象获取HidD_GetPreparsedData并获取容器的能力
             '
             success = HidApiDeclarations.HidD_GetPreparsedData(hidHandle, PreparsedDataPointer)
-            base64String = Convert.ToBase64String(PreparsedData)
             MyHidP_STATUS = HidApiDeclarations.HidP_GetCaps(PreparsedDataPointer, Capabilities)
 
             If MyHidP_STATUS <> 0 Then
@@ -703,12 +688,7 @@ Public Class HIDClass
     '   准备接收HID并行包数据，此过程需要调用API
     '
     Public Sub PrepareForOverlappedInputReport()
-        Dim SecurityAttributes As FileIOApiDeclarations.SECURITY_ATTRIBUTES
         Try
-
-            SecurityAttributes.lpSecurityDescriptor = 0
-            SecurityAttributes.bInheritHandle = -1
-            SecurityAttributes.nLength = Len(SecurityAttributes)
 
             ' Auto-reset event, created signaled; ReadFile resets it when the overlapped read
             ' starts, so the initial state does not end the first wait early.
@@ -834,8 +814,7 @@ Public Class HIDClass
         Catch ex As Exception
             HandleException(ex)
         End Try
-        ' Nothing converts to False in a Boolean function.
-        Return Nothing
+        Return False
     End Function
 
     Public Shared Sub HandleException(ByVal ex As Exception)
